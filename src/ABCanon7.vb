@@ -512,6 +512,28 @@ Partial Public Class ABCanon7
         Return ans
     End Function
 
+    ''' <summary>
+    ''' Only one shot may run at a time; a second call throws while gShootTCS is still set.
+    ''' </summary>
+    Public Async Function ShootAsyc() As Task(Of eErrors)
+        If Me.gShootTCS IsNot Nothing Then
+            Throw New InvalidOperationException("Shooting already in progress")
+        End If
+        Me.gShootTCS = New TaskCompletionSource(Of Object)()
+        ' On success this waits for gShootTCS to be completed, which this method never does
+        ' itself.
+        Dim Result As eErrors = CType(ABCanonShoot(Me.CameraHandle), eErrors)
+        If IsError(CInt(Result)) Then
+            Me.CameraError = Result
+        Else
+            Me.CameraError = eErrors.ABC_RETVAL_OK
+            Await Me.gShootTCS.Task
+        End If
+        ' Cleared on both the error and success paths so the next shot is allowed.
+        Me.gShootTCS = Nothing
+        Return Result
+    End Function
+
 #End Region
 
 #Region "Advanced settings"

@@ -212,22 +212,6 @@ Partial Public Class ABCanon7
 
     End Function
 
-    ''' <summary>
-    ''' Has no token and retries immediately until the result is not BUSY, then returns that code.
-    ''' </summary>
-    Public Async Function ShootAsyc() As Task(Of eErrors)
-        Return Await Task(Of eErrors).Factory.StartNew(
-            Function()
-                Dim ans As eErrors
-                Do
-                    ans = CType(ABCanonShoot(CameraHandle), eErrors)
-                    If ans <> eErrors.ABC_RETVAL_BUSY Then Exit Do
-                Loop While True
-                Return ans
-            End Function)
-
-    End Function
-
 #End Region
 
 

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Threading
 Imports CalsaRia.ABCanon7
 
 Public Class Main
@@ -133,6 +134,11 @@ Public Class Main
         UpdateParameters()
         UpdateAllButtonsStatus()
 
+    End Sub
+
+    Private Sub Main_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        ' Disconnecting unregisters the camera's callback, so no event reaches the closed window.
+        If Not IsNothing(Camera) Then Camera.Dispose()
     End Sub
 
     Private Sub Main_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
@@ -928,104 +934,90 @@ Public Class Main
     End Sub
 
     Private Async Sub BtnShoot_Click(sender As Object, e As EventArgs) Handles BtnShoot.Click
-        Dim rs As Integer
+        Shoot()
+    End Sub
 
-        ' If the custom white balance cannot be set, the shot is cancelled before anything is
-        ' taken.
-        If Not Camera.SetCustomWB Then
-            MsgBox("Cannot set custom WB!", MsgBoxStyle.Exclamation)
-            Exit Sub
-        End If
-
+    Private Async Sub Shoot()
         If RegConfig.TimerEnabled Then
-conta:      rs = Camera.RemainingShots
-            If MsgBox("Timer will shoot " & Convert.ToString(Math.Min(RegConfig.TimerCount, rs)) & " images; continue? (available shots:" & Convert.ToString(rs) & ")",
-                           CType(MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation, MsgBoxStyle), Nothing) <> MsgBoxResult.Ok Then Exit Sub
-            ' Both prompts come before InTimerShooting is set, so cancelling leaves the form
-            ' unchanged.
-            If RegConfig.ViewImageMode = RegistryConfig.eViewImageMode.DefaultImageViewer Then
-                If MsgBox("With Timer, 'View image after shooting' is ignored, continue?", CType(MsgBoxStyle.YesNo + MsgBoxStyle.Exclamation, MsgBoxStyle), Nothing) <> MsgBoxResult.Yes Then Exit Sub
+            ' A press during a running series cancels it instead of starting another.
+            If InTimerShooting Then
+                Try
+                    gCancellationTS.Cancel()
+                Catch ex As Exception
+                End Try
+                Return
             End If
-
-            Dim i As Integer
-            ' rx limits the shown end time to the shots the camera can still take. Example:
-            ' TimerCount 10, interval 5 s and 4 shots left give an end time of start + 20 s. The
-            ' loop itself runs TimerCount times.
-            Dim rx As Integer = Math.Min(RegConfig.TimerCount, rs)
-            Dim StartedOn As Date = Date.Now
-            Dim NextTimer As TimeSpan
-            Dim nextShot As Date = StartedOn
-            Dim tValue As String
 
             InTimerShooting = True
-            Me.Cursor = Cursors.WaitCursor
+            Dim ImageNumber As Integer = 1
+            Dim LastIndex As Integer
+            Dim StepValue As Integer
+            ' TimerCount 0 means endless: Step 0 keeps Index at 0 until cancelled. TimerCount 3
+            ' gives indexes 0 to 2, three shots.
+            If RegConfig.TimerCount = 0 Then
+                StepValue = 0
+                LastIndex = 1
+            Else
+                StepValue = 1
+                LastIndex = RegConfig.TimerCount - 1
+            End If
 
-            Dim theittask As System.Threading.CancellationToken = gCancellationTS.Token
-
-            For i = 1 To RegConfig.TimerCount
-
-                ' Only minutes and seconds are shown, so times one hour apart look the same.
-                tValue = nextShot.ToString("mm:ss") & " / " & StartedOn.AddSeconds(RegConfig.TimerInterval * rx).ToString("mm:ss")
-                LblTimer.Text = tValue
+            If RegConfig.TimerDelay <> 0 Then
+                ShowNotification("Starting delay...", False)
                 Try
-                    'Do shooting work in other task
-                    Await Task.Run(Sub()
-                                       Camera.TakePicture()
-                                       System.Threading.Thread.Sleep(1500)  'Some time to process image CFON --> if optionName = 1 it becomes OFF
-                                       Camera.SetOptionValue(eOptionName.CFON, 0)
-                                   End Sub,
-                                       theittask)
-                Catch TaskAbort As Threading.Tasks.TaskCanceledException
-                    Exit Sub
+                    Await Task.Delay(RegConfig.TimerDelay * 1000, gCancellationTS.Token)
+                Catch ex As TaskCanceledException
+                    ' With LastIndex -1 the loop runs no iterations.
+                    LastIndex = -1
                 End Try
+            End If
 
-                ' Shot times are counted from the fixed start, not from when the last shot
-                ' finished, so delays do not add up. Example: with a 10 s interval and a shot that
-                ' takes 3 s, the wait is 7 s. A shot longer than the interval gives no wait at
-                ' all.
-                nextShot = nextShot.AddSeconds(RegConfig.TimerInterval)
-                NextTimer = nextShot.Subtract(Date.Now)
-                ' No delay is needed after the last shot.
-                If i = RegConfig.TimerCount Then Exit For
+            For Index As Integer = 0 To LastIndex Step StepValue
+                ShowNotification(String.Format("Shooting image #{0}", ImageNumber), True)
+                If gCancellationTS.IsCancellationRequested Then Exit For
+                If gCancellationTS.IsCancellationRequested Then Exit For
 
-                If NextTimer.TotalMilliseconds > 0 Then
-                    Await Task.Delay(CInt(NextTimer.TotalMilliseconds), theittask)
+                Dim DelayTask As Task = Nothing
+                ' The interval starts before the shot, so it includes the shot's own time. The
+                ' last shot gets no interval.
+                If Index < LastIndex Then
+                    DelayTask = Task.Delay(RegConfig.TimerInterval * 1000, gCancellationTS.Token)
                 End If
-                If theittask.IsCancellationRequested Then Exit Sub
 
+                Dim Result As ABCanon7.eErrors = Await Camera.ShootAsyc()
+                ' A failed shot keeps the same number for the next attempt.
+                If Result = ABCanon7.eErrors.ABC_RETVAL_OK Then
+                    ImageNumber += 1
+                End If
+
+                If Index < LastIndex Then
+                    Try
+                        ' Cancellation here is checked at the top of the next iteration.
+                        Await DelayTask
+                    Catch ex As TaskCanceledException
+                    End Try
+                End If
             Next
 
-            ' A cancelled source cannot be reset, so a new one is created to give the next
-            ' sequence an uncancelled token.
-            gCancellationTS.Dispose()
-            gCancellationTS = New System.Threading.CancellationTokenSource
-
-            Me.Cursor = Cursors.Default
+            If gCancellationTS.IsCancellationRequested Then
+                ShowNotification("Timer shooting cancelled!", True)
+            Else
+                ShowNotification("Timer shooting done!", True)
+            End If
+            ' A cancelled source cannot be reset, so each series needs a new one.
+            gCancellationTS = New CancellationTokenSource()
             InTimerShooting = False
-
         Else
-            'Shoot, without save data
-            rs = Camera.RemainingShots
-
-            If Not SaveDataValid Then
-                If MsgBox("No valid destination save data are available. Camera can store only images on CF." & vbCrLf & "Do you want to disable saving to PC, change saving data and try again?", CType(MsgBoxStyle.YesNo + MsgBoxStyle.Exclamation, MsgBoxStyle), "") = MsgBoxResult.Yes Then
-                    DestinationFolderToolStripMenuItem_Click(sender, e)
-                    GoTo conta
-                Else
-                    Exit Sub
+            If Not gIgnoreButtonClicks Then
+                Camera.Shoot()
+                If Camera.CameraError = ABCanon7.eErrors.ABC_RETVAL_OK Then
+                    gIgnoreButtonClicks = True
+                    gShutterOpen = True
                 End If
+                UpdateAllButtonsStatus()
             End If
-            If rs <> 1 Then
-                If MsgBox("You are asking to shoot a single photo but available photos are " & Convert.ToString(rs) &
-                             vbCrLf & "Continue : OK" & vbCrLf & "Check Timer settings and restart: CANCEL", CType(MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation, MsgBoxStyle)) <> MsgBoxResult.Ok Then Exit Sub
-            End If
-
-            Camera.TakePicture()
-            ' In single-shot mode CFON is reset right away, without the 1.5 s pause used in the
-            ' timed sequence.
-            Camera.SetOptionValue(eOptionName.CFON, 0)
         End If
-
+        BtnShoot.ImageIndex = iShootButtonImageIndex(False)
     End Sub
 
     Private Sub AboutToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AboutToolStripMenuItem.Click
@@ -1056,8 +1048,8 @@ conta:      rs = Camera.RemainingShots
 
             If WasEnabled And Not RegConfig.TimerEnabled And InTimerShooting Then
                 Try
-                    ' Cancelling stops the pending Task.Delay or task start in BtnShoot_Click. Any
-                    ' exception from Cancel is ignored.
+                    ' Cancelling stops the pending Task.Delay in Shoot. Any exception from Cancel is
+                    ' ignored.
                     gCancellationTS.Cancel()
                 Catch ex As Exception
 
