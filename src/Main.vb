@@ -913,8 +913,9 @@ Public Class Main
     Private Sub DestinationFolderToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DestinationFolderToolStripMenuItem.Click
         Dim sConfig As SaveToSelection = New SaveToSelection
         sConfig.SaveToSelection_Load(Me, RegConfig)
-        ' Reloading applies the new folder and prefix to the camera and recomputes SaveDataValid.
-        If sConfig.DialogResult = DialogResult.OK Then LoadRegistryConfig()
+        ' Reloading applies the new folder and prefix to the camera and recomputes SaveDataValid,
+        ' which the warning and the Shoot button then follow.
+        If sConfig.DialogResult = DialogResult.OK Then LoadRegistryConfig() : UpdateAllButtonsStatus()
     End Sub
 
     'If Bulb option is not enabled bulb is like being disabled and you cannot set to BULB but you can change parameters, 

@@ -55,6 +55,7 @@ Public Class StartTests
                  Assert.Equal(Serial5D, CameraOf(Window).SerialNumber)
                  Assert.Equal("Owner 2", Window.TSLOwner.Text)
                  Assert.False(Window.MIAllowBulbSelection.Enabled)
+                 Pump(0.5)
                  Window.Close()
 
                  WhenShown(Of CameraSelection)(Sub(Dialog) Dialog.BtnCancel.PerformClick())

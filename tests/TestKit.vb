@@ -92,6 +92,8 @@ Friend Module TestKit
                              Failure = ExceptionDispatchInfo.Capture(ex)
                          End Try
                          Try
+                             ' Events still on their way are let in before the windows close.
+                             Pump(0.5)
                              For Each Window As Form In Application.OpenForms.Cast(Of Form).ToArray()
                                  Window.Close()
                              Next
