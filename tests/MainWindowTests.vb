@@ -17,6 +17,8 @@ Public Class MainWindowTests
                  KeepSettings(Serial350D)
                  Dim Window As Main = OpenMain()
                  Assert.Equal({"250", "F/5.6", "100", "", "277"}, {Window.LblShutterSpeed.Text, Window.LblAperture.Text, Window.LblISO.Text, Window.LblColorTemp.Text, Window.LblAvailableShot.Text})
+                 Assert.Equal({13, 18, 8, 13, 3, 3, 2, 2, 2, 2, 2, 6}, {Window.ILModeDial, Window.ILWhiteBalance, Window.ILMetering, Window.ILPictureQuality, Window.ILSaveTo, Window.ILDriveMode, Window.ILBattery, Window.ILBtnBegin, Window.ILBtnLeft, Window.ILBtnRight, Window.ILBtnEnd, Window.ILBtnShoot}.Select(Function(List) List.Images.Count))
+                 Assert.NotNull(Window.BtnTimerSettings.Image)
                  Assert.NotNull(Window.PBModeDial.Image)
                  Assert.NotNull(Window.PBMetering.Image)
                  Assert.NotNull(Window.PBPictureQuality.Image)
