@@ -110,25 +110,24 @@ static int third_stop_index(uint32_t v, uint32_t base, int count) {
     return (off == 0 || off == 3 || off == 5) && i < count ? i : -1;
 }
 
+/* Appends the third-stop scale from first to last (steps 3, 2, 3) to out[n...]; returns the new n. */
+static int third_stops(uint32_t *out, int n, uint32_t first, uint32_t last) {
+    for (uint32_t v = first; v <= last; v++)
+        if (third_stop_index(v, first, 999) >= 0) out[n++] = v;
+    return n;
+}
+
 /* Fills out (up to 80 entries) with the camera's list for setting s; returns the count. */
 static int get_list(const camera *c, int s, uint32_t *out) {
     const uint32_t *src = NULL;
     int n = 0;
     switch (s) {
     case S_DIAL: src = DIAL; n = COUNT(DIAL); break;
-    case S_SHUTTER: {
-        uint32_t fastest = c->type == TYPE_5D ? 0xA0 : 0x98; /* 1/8000 and 1/4000 */
+    case S_SHUTTER:
         if (c->options & OPT_BULB_IN_LIST) out[n++] = BULB;
-        for (uint32_t b = 0x10; b <= fastest; b += 8)
-            for (int k = 0; k < 3; k++)
-                if (b + (uint32_t[]){0, 3, 5}[k] <= fastest) out[n++] = b + (uint32_t[]){0, 3, 5}[k];
-        return n;
-    }
-    case S_APERTURE: /* a lens from f/2.8 to f/22 */
-        for (uint32_t b = 0x20; b <= 0x50; b += 8)
-            for (int k = 0; k < 3; k++)
-                if (b + (uint32_t[]){0, 3, 5}[k] <= 0x50) out[n++] = b + (uint32_t[]){0, 3, 5}[k];
-        return n;
+        return third_stops(out, n, 0x10, c->type == TYPE_5D ? 0xA0 : 0x98); /* to 1/8000, 1/4000 */
+    case S_APERTURE:
+        return third_stops(out, n, 0x20, 0x50); /* a lens from f/2.8 to f/22 */
     case S_ISO: src = ISO; n = COUNT(ISO); break;
     case S_EXPCOMP: case S_FLASHCOMP: src = EXPCOMP; n = COUNT(EXPCOMP); break;
     case S_METERING: src = METERING; n = COUNT(METERING); break;
