@@ -299,8 +299,8 @@ Public Class Main
                 TSLPB.Value = CType(CameraEvent.EventSize, Int32)
 
             Case eEventID.ABC_EVENT_CAMERA_DISCONNECTED
-                ShowNotification("Camera disconnected", False)
                 gCameraDisconnected = True
+                ShowNotification("Camera disconnected", False)
                 gShutterOpen = False
                 UpdateAllButtonsStatus()
 
@@ -695,7 +695,7 @@ Public Class Main
         Dim SelectedIndex As Integer = SelectedControlIdx
         ' Unlike DisplayPanel_Paint, this reads Camera without a Nothing check, so it must run
         ' only after Camera has been created.
-        If gShutterOpen Or Camera.CameraError <> eErrors.ABC_RETVAL_OK Or gCameraDisconnected Then SelectedIndex = cSELIDX_NONE
+        If gShutterOpen Or gIsBusy Or Camera.CameraError <> eErrors.ABC_RETVAL_OK Or gCameraDisconnected Then SelectedIndex = cSELIDX_NONE
 
         Select Case SelectedIndex
 
