@@ -119,8 +119,8 @@ Partial Public Class ABCanon7
 #Region "GET ALL PARAMETERS"
     ''' <summary>
     ''' Fills the shared gShotParms on a pool thread, so the sync property and the other async calls
-    ''' write into the same array. The result code is not returned: the buffer comes back for any
-    ''' non-BUSY result.
+    ''' write into the same array. The result code is not returned: an error other than BUSY returns
+    ''' Nothing instead of the buffer.
     ''' </summary>
     Public Async Function GetAllImgSettingsAsync(ByVal ct As CancellationToken) As Task(Of UInt32())
         Return Await Task(Of UInt32()).Factory.StartNew(
@@ -135,6 +135,7 @@ Partial Public Class ABCanon7
                     ' Cancellation returns Nothing instead of the buffer.
                     If ct.IsCancellationRequested Then Return Nothing
                     ans = CType(ABCanonGetAllSettings(CameraHandle, gShotParms, l), eErrors)
+                    If ans <> eErrors.ABC_RETVAL_BUSY AndAlso IsError(ans) Then Return Nothing
                     If ans <> eErrors.ABC_RETVAL_BUSY Then Exit Do
                 Loop While True
                 Return gShotParms
@@ -142,8 +143,8 @@ Partial Public Class ABCanon7
     End Function
 
     ''' <summary>
-    ''' Has no token and retries until the result is not BUSY. It also writes into the shared
-    ''' gShotParms.
+    ''' Has no token and retries until the result is not BUSY; another error returns Nothing. It
+    ''' also writes into the shared gShotParms.
     ''' </summary>
     Public Async Function GetAllImgSettingsAsync() As Task(Of UInt32())
         Return Await Task(Of UInt32()).Factory.StartNew(
@@ -156,6 +157,7 @@ Partial Public Class ABCanon7
 
                 Do
                     ans = CType(ABCanonGetAllSettings(CameraHandle, gShotParms, l), eErrors)
+                    If ans <> eErrors.ABC_RETVAL_BUSY AndAlso IsError(ans) Then Return Nothing
                     If ans <> eErrors.ABC_RETVAL_BUSY Then Exit Do
                 Loop While True
                 Return gShotParms
@@ -164,7 +166,7 @@ Partial Public Class ABCanon7
 
 
     ''' <summary>
-    ''' The token is checked before every attempt, and cancellation returns Nothing.
+    ''' The token is checked before every attempt, and cancellation or an error returns Nothing.
     ''' </summary>
     Public Async Function GetAllImgSettingsTaskAsync(ByVal ct As CancellationToken) As Task(Of UInt32())
         Return Await Task(Of UInt32()).Factory.StartNew(
@@ -178,6 +180,7 @@ Partial Public Class ABCanon7
                     If ct.IsCancellationRequested Then Return Nothing
                     Dim ans As eErrors
                     ans = CType(ABCanonGetAllSettings(CameraHandle, gShotParms, l), eErrors)
+                    If ans <> eErrors.ABC_RETVAL_BUSY AndAlso IsError(ans) Then Return Nothing
                     If ans <> eErrors.ABC_RETVAL_BUSY Then Exit Do
                 Loop While True
                 Return gShotParms

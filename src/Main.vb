@@ -249,14 +249,14 @@ Public Class Main
                 ShowNotification("Image saved: " & Path.GetFileName(FullFilename), True)
 
                 Dim SelectedView As RegistryConfig.eViewImageMode = RegConfig.ViewImageMode
-                ' During a timed sequence no viewer is opened, so a new window does not appear for
-                ' every frame.
-                If SelectedView = RegistryConfig.eViewImageMode.DefaultImageViewer AndAlso InTimerShooting Then
+                ' With the "not in Timer mode" choice no viewer is opened during a timed sequence, so
+                ' a new window does not appear for every frame.
+                If SelectedView = RegistryConfig.eViewImageMode.DefaultImageViewerNotInTimer AndAlso InTimerShooting Then
                     SelectedView = RegistryConfig.eViewImageMode.DoNotShow
                 End If
 
                 Select Case SelectedView
-                    Case RegistryConfig.eViewImageMode.DefaultImageViewer
+                    Case RegistryConfig.eViewImageMode.DefaultImageViewer, RegistryConfig.eViewImageMode.DefaultImageViewerNotInTimer
                         ' When JPEGOnly is set, only JPG saves open the viewer; otherwise both JPG
                         ' and CR2 saves do.
                         If Not RegConfig.JPEGOnly Or CameraEvent.EventID = eEventID.ABC_EVENT_JPG_SAVED Then
@@ -686,7 +686,7 @@ Public Class Main
         ' each side, so it shows as a frame. Example: a 77x29 label gets an 85x37 frame.
         Dim SelectionRectangle As Rectangle = New Rectangle(TargetControl.Location, TargetControl.Size)
         SelectionRectangle.Inflate(4, 4)
-        e.Graphics.FillRectangle(New SolidBrush(Color.Black), SelectionRectangle)
+        e.Graphics.FillRectangle(Brushes.Black, SelectionRectangle)
 
     End Sub
 
@@ -792,7 +792,16 @@ Public Class Main
         End If
 
         gp.AddEllipse(Inset, Inset, Diameter, Diameter)
-        sender.Region = New Region(gp)
+        Dim NewRegion As New Region(gp)
+        gp.Dispose()
+        ' Setting the region repaints the button, so it is replaced only when the shape changes.
+        If IsNothing(sender.Region) OrElse Not NewRegion.Equals(CType(sender.Region, Region), e.Graphics) Then
+            Dim OldRegion As Region = sender.Region
+            sender.Region = NewRegion
+            If Not IsNothing(OldRegion) Then OldRegion.Dispose()
+        Else
+            NewRegion.Dispose()
+        End If
 
     End Sub
 

@@ -9,6 +9,7 @@ Public Class RegistryConfig
     Public Enum eViewImageMode
         DoNotShow = 0
         DefaultImageViewer = 1
+        DefaultImageViewerNotInTimer = 2
     End Enum
 
     Private gKeyName As String

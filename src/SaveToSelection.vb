@@ -34,10 +34,10 @@ Public Sub SaveToSelection_Load(ByVal Parent As Form, ByRef RegConfig As Registr
             Selected.Checked = True
         End If
 
-        ' JPEGOnly is loaded only for DefaultImageViewer; for other modes the checkbox stays
+        ' JPEGOnly is loaded only for the two viewer modes; for DoNotShow the checkbox stays
         ' unchecked.
         Select Case RegConfig.ViewImageMode
-            Case RegistryConfig.eViewImageMode.DefaultImageViewer
+            Case RegistryConfig.eViewImageMode.DefaultImageViewer, RegistryConfig.eViewImageMode.DefaultImageViewerNotInTimer
                 CkDefaultViewJPGOnly.Checked = RegConfig.JPEGOnly
         End Select
 
@@ -87,7 +87,7 @@ Public Sub SaveToSelection_Load(ByVal Parent As Form, ByRef RegConfig As Registr
         If sender.checked = True Then
             If RBView0.Checked = True Then ViewOption = RegistryConfig.eViewImageMode.DoNotShow
             If RBView1.Checked = True Then ViewOption = RegistryConfig.eViewImageMode.DefaultImageViewer
-            If RBView2.Checked = True Then ViewOption = RegistryConfig.eViewImageMode.DefaultImageViewer
+            If RBView2.Checked = True Then ViewOption = RegistryConfig.eViewImageMode.DefaultImageViewerNotInTimer
 
             If ViewOption = RegistryConfig.eViewImageMode.DoNotShow Then
                 CkDefaultViewJPGOnly.Enabled = False

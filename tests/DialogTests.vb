@@ -78,26 +78,26 @@ Public Class DialogTests
                                                    Dialog.TxtDestinationFolder.Text = Folder
                                                    Dialog.TxtFilePrefix.Text = "DLG_"
                                                    Dialog.NUDDigits.Value = 2
-                                                   Dialog.RBView1.Checked = True
+                                                   Dialog.RBView2.Checked = True
                                                    Dialog.CkDefaultViewJPGOnly.Checked = True
                                                    Dialog.BtnOK.PerformClick()
                                                End Sub)
                  Window.DestinationFolderToolStripMenuItem.PerformClick()
                  Dim Kept As New RegistryConfig("ABCanon7\" & Serial350D)
                  Assert.Equal({Folder, "DLG_", "2"}, {Kept.DestinationFolder, Kept.ImagePrefix, CStr(Kept.NumberOfDigits)})
-                 Assert.Equal(RegistryConfig.eViewImageMode.DefaultImageViewer, Kept.ViewImageMode)
+                 Assert.Equal(RegistryConfig.eViewImageMode.DefaultImageViewerNotInTimer, Kept.ViewImageMode)
                  Assert.True(Kept.JPEGOnly)
                  ShootAndWait(Window)
                  Assert.True(File.Exists(Path.Combine(Folder, "DLG_01.JPG")))
 
                  Dim Shown As String = Nothing
                  WhenShown(Of SaveToSelection)(Sub(Dialog)
-                                                   Shown = Dialog.TxtFilePrefix.Text
+                                                   Shown = Dialog.TxtFilePrefix.Text & " " & Dialog.RBView2.Checked & " " & Dialog.CkDefaultViewJPGOnly.Checked
                                                    Dialog.TxtFilePrefix.Text = "NOT_"
                                                    Dialog.BtnCancel.PerformClick()
                                                End Sub)
                  Window.DestinationFolderToolStripMenuItem.PerformClick()
-                 Assert.Equal({"DLG_", "DLG_"}, {Shown, New RegistryConfig("ABCanon7\" & Serial350D).ImagePrefix})
+                 Assert.Equal({"DLG_ True True", "DLG_"}, {Shown, New RegistryConfig("ABCanon7\" & Serial350D).ImagePrefix})
              End Sub)
     End Sub
 
