@@ -2,7 +2,7 @@
  * STAND-IN for the camera library ABCanon7.dll, which drives Canon 350D/5D cameras over USB.
  * Neither the library nor a camera can be had here, so this plain replacement simulates the
  * cameras for the program and its tests. It is written from the callers in src/
- * (ABCanon7.vb.ABCCamera3.vb declares every export used), not from any published library.
+ * (ABCanon7.NativeMethods.vb declares every export used), not from any published library.
  *
  * Cameras: ABCANON7_CAMERAS lists them, e.g. "350D,5D" (unset: one 350D; empty: none).
  * Build:   gcc -shared -fPIC -pthread -o libABCanon7.so ABCanon7.c
@@ -75,7 +75,7 @@ static void xfree(void *q) {
     free(p);
 }
 
-/* ---- the cameras' lists: values from the enums in ABCanon7.vb.ABCPictureQuality.vb ---- */
+/* ---- the cameras' lists: values from the enums in ABCanon7.ImgSettings.vb ---- */
 static const uint32_t DIAL[] = {0, 0x101, 0x102, 0x103, 0x104, 0x105, 0x107, 0x800, 0x200, 0xA00,
                                 0x900, 0x500, 0xF00};
 static const uint32_t ISO[] = {0x48, 0x50, 0x58, 0x60, 0x68};
