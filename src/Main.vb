@@ -25,9 +25,8 @@ Public Class Main
 
     Dim gSelectedControlIdx As Integer = cSELIDX_NONE
     ''' <summary>
-    ''' cSELIDX_SAVETO is also written as a literal -1 in iChangeParameter, so the two must change
-    ''' together. cSELIDX_NONE must stay clear of -1 and of every eImgSetting value, which are 0 or
-    ''' more.
+    ''' cSELIDX_NONE must stay clear of cSELIDX_SAVETO and of every eImgSetting value, which are 0
+    ''' or more.
     ''' </summary>
     Const cSELIDX_NONE = -99, cSELIDX_SAVETO = -1
 
@@ -115,7 +114,7 @@ Public Class Main
         End Try
 
         'Set Camera options
-        Camera.Options = CType(98, eOptions)
+        Camera.Options = eOptions.HANDLE_THREAD_BUSY Or eOptions.BUSYPOLL Or eOptions.PCT2
 
         'Camera owner
         TSLOwner.Text = Camera.OwnerName
@@ -231,9 +230,9 @@ Public Class Main
 
             Case eEventID.ABC_EVENT_BATTERY_STATUS_CHANGED
                 UpdateBattery(CType(CameraEvent.EventSize, eBatteryStatus))
-                ' A status of 3 or less is treated as low battery. The camera is then marked
-                ' disconnected, which turns off shooting and the change buttons.
-                If CameraEvent.EventSize <= 3 Then
+                ' A status of ABC_BATTERY_LOW or less is treated as low battery. The camera is then
+                ' marked disconnected, which turns off shooting and the change buttons.
+                If CameraEvent.EventSize <= eBatteryStatus.ABC_BATTERY_LOW Then
                     ShowNotification("Low Battery!", False)
                     gCameraDisconnected = True
                     UpdateAllButtonsStatus()
@@ -405,20 +404,20 @@ Public Class Main
         MustShowShutterSpeed = True
 
         'Mode Dial
-        Select Case ParamValue(0) 'Mode dial has no writable parameter
-            Case &H0 : ImageIndex = 0 '<-- AUTO
-            Case &H101 : ImageIndex = 1 '<-- P
-            Case &H102 : ImageIndex = 2 '<-- Tv
-            Case &H103 : ImageIndex = 3 '<-- Av
-            Case &H104 : ImageIndex = 4 '<-- M
-            Case &H105 : ImageIndex = 5 '<-- A-DEP
-            Case &H800 : ImageIndex = 6 '<-- Portrait
-            Case &H200 : ImageIndex = 7 '<-- Landscape
-            Case &HA00 : ImageIndex = 8 '<-- Closeup
-            Case &H900 : ImageIndex = 9 '<-- Sports
-            Case &H500 : ImageIndex = 10 '<-- NightPortrait
-            Case &HF00 : ImageIndex = 11 '<-- NoFlash
-            Case &H107 : ImageIndex = 12 : MustShowShutterSpeed = False '<-- Bulb
+        Select Case ParamValue(eImgSetting.ABC_IMGSETTING_MODE_DIAL) 'Mode dial has no writable parameter
+            Case eSPModeDial.ABC_DIALMODE_AUTO : ImageIndex = 0 '<-- AUTO
+            Case eSPModeDial.ABC_DIALMODE_PROGRAM : ImageIndex = 1 '<-- P
+            Case eSPModeDial.ABC_DIALMODE_Tv : ImageIndex = 2 '<-- Tv
+            Case eSPModeDial.ABC_DIALMODE_Av : ImageIndex = 3 '<-- Av
+            Case eSPModeDial.ABC_DIALMODE_MANUAL : ImageIndex = 4 '<-- M
+            Case eSPModeDial.ABC_DIALMODE_A_DEP : ImageIndex = 5 '<-- A-DEP
+            Case eSPModeDial.ABC_DIALMODE_PORTRAIT : ImageIndex = 6 '<-- Portrait
+            Case eSPModeDial.ABC_DIALMODE_LANDSCAPE : ImageIndex = 7 '<-- Landscape
+            Case eSPModeDial.ABC_DIALMODE_CLOSEUP : ImageIndex = 8 '<-- Closeup
+            Case eSPModeDial.ABC_DIALMODE_SPORTS : ImageIndex = 9 '<-- Sports
+            Case eSPModeDial.ABC_DIALMODE_NIGHT_PORTRAIT : ImageIndex = 10 '<-- NightPortrait
+            Case eSPModeDial.ABC_DIALMODE_NO_FLASH : ImageIndex = 11 '<-- NoFlash
+            Case eSPModeDial.ABC_DIALMODE_BULB : ImageIndex = 12 : MustShowShutterSpeed = False '<-- Bulb
             Case Else : ImageIndex = -1
         End Select
 
@@ -431,16 +430,16 @@ Public Class Main
         'White Balance
         'Images are half gray, so I use them only if they cannot be modified (NOT EnabledControls)
         'othewise I use the ones with black background'
-        Select Case ParamValue(7)
-            Case &H0 : ImageIndex = 0 '<-- Automatic
-            Case &H1 : ImageIndex = 1 '<-- DayLight
-            Case &H2 : ImageIndex = 2 '<-- Cloudy
-            Case &H3 : ImageIndex = 3 '<-- Tungsten
-            Case &H4 : ImageIndex = 4 '<-- Fluorescent
-            Case &H5 : ImageIndex = 5 '<-- Flash
-            Case &H6 : ImageIndex = 6 '<-- Custom
-            Case &H8 : ImageIndex = 7 '<-- Shade
-            Case &H9 : ImageIndex = 8 '<-- ColorTemperature
+        Select Case ParamValue(eImgSetting.ABC_IMGSETTING_WHITE_BALANCE)
+            Case eSPWhiteBalance.ABC_WB_AUTO : ImageIndex = 0 '<-- Automatic
+            Case eSPWhiteBalance.ABC_WB_DAY_LIGHT : ImageIndex = 1 '<-- DayLight
+            Case eSPWhiteBalance.ABC_WB_CLOUDY : ImageIndex = 2 '<-- Cloudy
+            Case eSPWhiteBalance.ABC_WB_TUNGSTEN : ImageIndex = 3 '<-- Tungsten
+            Case eSPWhiteBalance.ABC_WB_FLUORESCENT : ImageIndex = 4 '<-- Fluorescent
+            Case eSPWhiteBalance.ABC_WB_FLASH : ImageIndex = 5 '<-- Flash
+            Case eSPWhiteBalance.ABC_WB_CUSTOM : ImageIndex = 6 '<-- Custom
+            Case eSPWhiteBalance.ABC_WB_SHADE : ImageIndex = 7 '<-- Shade
+            Case eSPWhiteBalance.ABC_WB_K : ImageIndex = 8 '<-- ColorTemperature
             Case Else : ImageIndex = -1
         End Select
 
@@ -455,20 +454,20 @@ Public Class Main
         DeselectIfNotEnabled(eImgSetting.ABC_IMGSETTING_WHITE_BALANCE)
 
         'Color Temperature
-        If ParamValue(7) <> &H9 Then
+        If ParamValue(eImgSetting.ABC_IMGSETTING_WHITE_BALANCE) <> eSPWhiteBalance.ABC_WB_K Then
             LblColorTemp.Text = ""
         Else
-            LblColorTemp.Text = CType(ParamValue(13), String)
+            LblColorTemp.Text = ParamValue(eImgSetting.ABC_IMGSETTING_COLOR_TEMPERATURE).ToString
         End If
 
         DeselectIfNotEnabled(eImgSetting.ABC_IMGSETTING_COLOR_TEMPERATURE)
 
         'Metering
-        Select Case ParamValue(5)
-            Case &H3 : ImageIndex = 0 '<-- Evaluative
-            Case &H4 : ImageIndex = 1 '<-- Partial
-            Case &H5 : ImageIndex = 2 '<-- CenterWeighted
-            Case &H1 : ImageIndex = 3 '<-- Spot
+        Select Case ParamValue(eImgSetting.ABC_IMGSETTING_METERING)
+            Case eSPMetering.ABC_METERING_EVALUATIVE : ImageIndex = 0 '<-- Evaluative
+            Case eSPMetering.ABC_METERING_PARTIAL : ImageIndex = 1 '<-- Partial
+            Case eSPMetering.ABC_METERING_CENTER_WEIGHTED : ImageIndex = 2 '<-- CenterWeighted
+            Case eSPMetering.ABC_METERING_SPOT : ImageIndex = 3 '<-- Spot
             Case Else : ImageIndex = -1
         End Select
 
@@ -483,20 +482,20 @@ Public Class Main
         DeselectIfNotEnabled(eImgSetting.ABC_IMGSETTING_METERING)
 
         'Picture Quality
-        Select Case ParamValue(8)
-            Case &H10320 : ImageIndex = 0 '<-- L Fine
-            Case &H10220 : ImageIndex = 1 '<-- L Normal
-            Case &H1010320 : ImageIndex = 2 '<-- M Fine
-            Case &H1010220 : ImageIndex = 3 '<-- M Normal
-            Case &H2010320 : ImageIndex = 4 '<-- S Fine
-            Case &H2010220 : ImageIndex = 5 '<-- S Normal
-            Case &H123420 : ImageIndex = 6 '<-- RAW + L Fine
-            Case &H122420 : ImageIndex = 7 '<-- RAW + L Normal
-            Case &H10123420 : ImageIndex = 8 '<-- RAW + M Fine
-            Case &H10122420 : ImageIndex = 9 '<-- RAW + M Normal
-            Case &H20123420 : ImageIndex = 10 '<-- RAW + S Fine
-            Case &H20122420 : ImageIndex = 11 '<-- RAW + S Normal
-            Case &H20420 : ImageIndex = 12 '<-- RAW
+        Select Case ParamValue(eImgSetting.ABC_IMGSETTING_PICTURE_QUALITY)
+            Case eSPPictureQuality.ABC_PICTUREQUALITY_L_FINE : ImageIndex = 0 '<-- L Fine
+            Case eSPPictureQuality.ABC_PICTUREQUALITY_L_NORMAL : ImageIndex = 1 '<-- L Normal
+            Case eSPPictureQuality.ABC_PICTUREQUALITY_M_FINE : ImageIndex = 2 '<-- M Fine
+            Case eSPPictureQuality.ABC_PICTUREQUALITY_M_NORMAL : ImageIndex = 3 '<-- M Normal
+            Case eSPPictureQuality.ABC_PICTUREQUALITY_S_FINE : ImageIndex = 4 '<-- S Fine
+            Case eSPPictureQuality.ABC_PICTUREQUALITY_S_NORMAL : ImageIndex = 5 '<-- S Normal
+            Case eSPPictureQuality.ABC_PICTUREQUALITY_RAW_L_FINE : ImageIndex = 6 '<-- RAW + L Fine
+            Case eSPPictureQuality.ABC_PICTUREQUALITY_RAW_L_NORMAL : ImageIndex = 7 '<-- RAW + L Normal
+            Case eSPPictureQuality.ABC_PICTUREQUALITY_RAW_M_FINE : ImageIndex = 8 '<-- RAW + M Fine
+            Case eSPPictureQuality.ABC_PICTUREQUALITY_RAW_M_NORMAL : ImageIndex = 9 '<-- RAW + M Normal
+            Case eSPPictureQuality.ABC_PICTUREQUALITY_RAW_S_FINE : ImageIndex = 10 '<-- RAW + S Fine
+            Case eSPPictureQuality.ABC_PICTUREQUALITY_RAW_S_NORMAL : ImageIndex = 11 '<-- RAW + S Normal
+            Case eSPPictureQuality.ABC_PICTUREQUALITY_RAW : ImageIndex = 12 '<-- RAW
             Case Else : ImageIndex = -1
         End Select
 
@@ -545,10 +544,10 @@ Public Class Main
         DeselectIfNotEnabled(eImgSetting.ABC_IMGSETTING_ISO)
 
         'Drive
-        Select Case ParamValue(11)
-            Case &H0 : ImageIndex = 0 '<-- Single Shot
-            Case &H1 : ImageIndex = 1 '<-- Continuous Shooting
-            Case &H100 : ImageIndex = 2 '<-- Timer 
+        Select Case ParamValue(eImgSetting.ABC_IMGSETTING_DRIVE_MODE)
+            Case eSPDriveMode.ABC_DRIVEMODE_SINGLE : ImageIndex = 0 '<-- Single Shot
+            Case eSPDriveMode.ABC_DRIVEMODE_CONTINUOUS : ImageIndex = 1 '<-- Continuous Shooting
+            Case eSPDriveMode.ABC_DRIVEMODE_SELF_TIMER : ImageIndex = 2 '<-- Timer 
             Case Else : ImageIndex = -1
         End Select
 
@@ -726,7 +725,7 @@ Public Class Main
                 If Not IsNothing(ValueList) Then
                     Dim CurrVal As UInteger = CType(Camera(CType(SelectedIndex, eImgSetting)), UInteger)
                     'only for ABC_IMGSETTING_SHUTTER_SPEED and bulb disabled
-                    If SelectedIndex = 1 And CurrVal = 4 And Not MIAllowBulbSelection.Checked Then
+                    If SelectedIndex = eImgSetting.ABC_IMGSETTING_SHUTTER_SPEED And CurrVal = eSPShutterSpeed3.ABC_SHUTTERSPEED3_BULB And Not MIAllowBulbSelection.Checked Then
                         BtnFirst.Enabled = False : BtnLeft.Enabled = False : BtnRight.Enabled = True : BtnLast.Enabled = True
                     Else
                         ' The value list is taken to be ordered, and it must not be empty. A
@@ -865,9 +864,9 @@ Public Class Main
 
         Select Case SelectedControlIdx
 
-            ' This is cSELIDX_SAVETO. A value of -1 (Left) selects PC only. Any other value,
-            ' including the 0 sent by First and Last, selects PC+CF.
-            Case -1
+            ' A value of -1 (Left) selects PC only. Any other value, including the 0 sent by First
+            ' and Last, selects PC+CF.
+            Case cSELIDX_SAVETO
                 If ChangeValue = -1 Then
                     CurrentSaveTo = eMySaveTo.PCOnly
                 Else
@@ -888,7 +887,7 @@ Public Class Main
             Case Else
                 'Only if bulb option is DISABLED and currentBULB is the value on the left, skip to 1/8 (since change type is eSetType.Change
                 'with a positive parameter, JUST change operation must be considered 
-                If SelectedControlIdx = eImgSetting.ABC_IMGSETTING_SHUTTER_SPEED AndAlso Not MIAllowBulbSelection.Checked AndAlso ChangeType = eSetType.Change AndAlso ChangeValue = 1 AndAlso Camera(eImgSetting.ABC_IMGSETTING_SHUTTER_SPEED) = 4 Then
+                If SelectedControlIdx = eImgSetting.ABC_IMGSETTING_SHUTTER_SPEED AndAlso Not MIAllowBulbSelection.Checked AndAlso ChangeType = eSetType.Change AndAlso ChangeValue = 1 AndAlso Camera(eImgSetting.ABC_IMGSETTING_SHUTTER_SPEED) = eSPShutterSpeed3.ABC_SHUTTERSPEED3_BULB Then
                     ChangeType = eSetType.First
                     ChangeValue = 0
                 End If
