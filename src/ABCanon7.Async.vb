@@ -34,7 +34,7 @@ Partial Public Class ABCanon7
             Function()
                 Dim ans As eErrors
                 Do
-                    ans = CType(ABCanonGetImgSetting(CameraHandle, ImgSetting), eErrors)
+                    ans = ABCanonGetImgSetting(CameraHandle, ImgSetting)
                     If ans <> eErrors.ABC_RETVAL_BUSY Then Return ans
                 Loop While True
                 Return eErrors.ABC_RETVAL_CANCELLED
@@ -47,7 +47,7 @@ Partial Public Class ABCanon7
     Public Async Function GetImgSettingAsync(ByVal ImgSetting As eImgSetting, ByVal ct As CancellationToken) As Task(Of eErrors)
         Return Await iExecAsync(ct,
             Function()
-                Return CType(ABCanonGetImgSetting(CameraHandle, ImgSetting), eErrors)
+                Return ABCanonGetImgSetting(CameraHandle, ImgSetting)
             End Function)
     End Function
 
@@ -63,7 +63,7 @@ Partial Public Class ABCanon7
                     If ct.IsCancellationRequested Then
                         Return eErrors.ABC_RETVAL_CANCELLED
                     End If
-                    ans = CType(ABCanonGetImgSetting(CameraHandle, ImgSetting), eErrors)
+                    ans = ABCanonGetImgSetting(CameraHandle, ImgSetting)
                     If ans <> eErrors.ABC_RETVAL_BUSY Then Return ans
                 Loop While True
                 Return eErrors.ABC_RETVAL_CANCELLED
@@ -81,7 +81,7 @@ Partial Public Class ABCanon7
             Function()
                 Dim ans As eErrors
                 Do
-                    ans = CType(ABCanonSetImgSetting(CameraHandle, ImgSetting, SetType, Value), eErrors)
+                    ans = ABCanonSetImgSetting(CameraHandle, ImgSetting, SetType, Value)
                     If ans <> eErrors.ABC_RETVAL_BUSY Then Return ans
                 Loop While True
                 Return eErrors.ABC_RETVAL_CANCELLED
@@ -94,7 +94,7 @@ Partial Public Class ABCanon7
     Public Async Function SetImgSettingAsync(ByVal ImgSetting As eImgSetting, ByVal SetType As eSetType, ByVal Value As Integer, ByVal ct As CancellationToken) As Task(Of eErrors)
         Return Await iExecAsync(ct,
             Function()
-                Return CType(ABCanonSetImgSetting(CameraHandle, ImgSetting, SetType, Value), eErrors)
+                Return ABCanonSetImgSetting(CameraHandle, ImgSetting, SetType, Value)
             End Function)
     End Function
 
@@ -108,7 +108,7 @@ Partial Public Class ABCanon7
                 Dim ans As eErrors
                 Do
                     If ct.IsCancellationRequested Then Return eErrors.ABC_RETVAL_CANCELLED
-                    ans = CType(ABCanonSetImgSetting(CameraHandle, ImgSetting, SetType, Value), eErrors)
+                    ans = ABCanonSetImgSetting(CameraHandle, ImgSetting, SetType, Value)
                     If ans <> eErrors.ABC_RETVAL_BUSY Then Return ans
                 Loop While True
                 Return eErrors.ABC_RETVAL_CANCELLED
@@ -134,7 +134,7 @@ Partial Public Class ABCanon7
                 Do
                     ' Cancellation returns Nothing instead of the buffer.
                     If ct.IsCancellationRequested Then Return Nothing
-                    ans = CType(ABCanonGetAllSettings(CameraHandle, gShotParms, l), eErrors)
+                    ans = ABCanonGetAllSettings(CameraHandle, gShotParms, l)
                     If ans <> eErrors.ABC_RETVAL_BUSY AndAlso IsError(ans) Then Return Nothing
                     If ans <> eErrors.ABC_RETVAL_BUSY Then Exit Do
                 Loop While True
@@ -156,7 +156,7 @@ Partial Public Class ABCanon7
                 End If
 
                 Do
-                    ans = CType(ABCanonGetAllSettings(CameraHandle, gShotParms, l), eErrors)
+                    ans = ABCanonGetAllSettings(CameraHandle, gShotParms, l)
                     If ans <> eErrors.ABC_RETVAL_BUSY AndAlso IsError(ans) Then Return Nothing
                     If ans <> eErrors.ABC_RETVAL_BUSY Then Exit Do
                 Loop While True
@@ -179,7 +179,7 @@ Partial Public Class ABCanon7
                 Do
                     If ct.IsCancellationRequested Then Return Nothing
                     Dim ans As eErrors
-                    ans = CType(ABCanonGetAllSettings(CameraHandle, gShotParms, l), eErrors)
+                    ans = ABCanonGetAllSettings(CameraHandle, gShotParms, l)
                     If ans <> eErrors.ABC_RETVAL_BUSY AndAlso IsError(ans) Then Return Nothing
                     If ans <> eErrors.ABC_RETVAL_BUSY Then Exit Do
                 Loop While True

@@ -522,8 +522,8 @@ Partial Public Class ABCanon7
         Me.gShootTCS = New TaskCompletionSource(Of Object)()
         ' On success this waits for gShootTCS to be completed, which this method never does
         ' itself.
-        Dim Result As eErrors = CType(ABCanonShoot(Me.CameraHandle), eErrors)
-        If IsError(CInt(Result)) Then
+        Dim Result As eErrors = ABCanonShoot(Me.CameraHandle)
+        If IsError(Result) Then
             Me.CameraError = Result
         Else
             Me.CameraError = eErrors.ABC_RETVAL_OK

@@ -89,7 +89,7 @@ Public Class Main
             If IsNothing(Cameras) Then
                 ' The form is shown first so the message appears over it, and then it is closed.
                 Show()
-                MsgBox("No supported cameras found!", CType(MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, MsgBoxStyle), Nothing)
+                MsgBox("No supported cameras found!", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, Nothing)
                 Me.Close()
                 Exit Sub
             Else
@@ -108,7 +108,7 @@ Public Class Main
             ' Any failure while connecting is reported as "Camera not found".
             Camera = New ABCanon7(ConnectMode, CameraIndex)
         Catch ex As Exception
-            MsgBox("Camera not found!", CType(MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, MsgBoxStyle), Nothing)
+            MsgBox("Camera not found!", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, Nothing)
             Me.Close()
             Exit Sub
         End Try
@@ -129,7 +129,7 @@ Public Class Main
 
         ' LoadRegistryConfig and the CurrentSaveTo setting must run first. UpdateParameters fills
         ' EnabledControls, which later selection clicks read.
-        UpdateBattery(CType(Camera.BatteryStatus, eBatteryStatus))
+        UpdateBattery(Camera.BatteryStatus)
         UpdateParameters()
         UpdateAllButtonsStatus()
 
@@ -229,7 +229,7 @@ Public Class Main
                 UpdateShootingStatus()
 
             Case eEventID.ABC_EVENT_BATTERY_STATUS_CHANGED
-                UpdateBattery(CType(CameraEvent.EventSize, eBatteryStatus))
+                UpdateBattery(CameraEvent.EventSize)
                 ' A status of ABC_BATTERY_LOW or less is treated as low battery. The camera is then
                 ' marked disconnected, which turns off shooting and the change buttons.
                 If CameraEvent.EventSize <= eBatteryStatus.ABC_BATTERY_LOW Then
@@ -292,10 +292,10 @@ Public Class Main
                 ' value at once instead of animating toward it. At 100 the extra step is skipped,
                 ' because 101 would exceed the default Maximum of 100 and throw.
                 If CameraEvent.EventSize <> 100 Then
-                    TSLPB.Value = CType(CameraEvent.EventSize + 1, Int32)
+                    TSLPB.Value = CameraEvent.EventSize + 1
                 End If
 
-                TSLPB.Value = CType(CameraEvent.EventSize, Int32)
+                TSLPB.Value = CameraEvent.EventSize
 
             Case eEventID.ABC_EVENT_CAMERA_DISCONNECTED
                 gCameraDisconnected = True
@@ -721,9 +721,9 @@ Public Class Main
             Case Else
 
                 'SEELCTED (and enabled), START, the only opportunity to enable a control
-                Dim ValueList = Camera.ShotParamValueList(CType(SelectedIndex, eImgSetting))
+                Dim ValueList = Camera.ShotParamValueList(SelectedIndex)
                 If Not IsNothing(ValueList) Then
-                    Dim CurrVal As UInteger = CType(Camera(CType(SelectedIndex, eImgSetting)), UInteger)
+                    Dim CurrVal As UInteger = Camera(SelectedIndex)
                     'only for ABC_IMGSETTING_SHUTTER_SPEED and bulb disabled
                     If SelectedIndex = eImgSetting.ABC_IMGSETTING_SHUTTER_SPEED And CurrVal = eSPShutterSpeed3.ABC_SHUTTERSPEED3_BULB And Not MIAllowBulbSelection.Checked Then
                         BtnFirst.Enabled = False : BtnLeft.Enabled = False : BtnRight.Enabled = True : BtnLast.Enabled = True
@@ -763,7 +763,7 @@ Public Class Main
 
     Private Sub Button_Paint(sender As Object, e As PaintEventArgs) Handles BtnFirst.Paint, BtnShoot.Paint, BtnRight.Paint, BtnLeft.Paint, BtnLast.Paint
 
-        Dim gp As System.Drawing.Drawing2D.GraphicsPath = New System.Drawing.Drawing2D.GraphicsPath
+        Dim gp As New Drawing2D.GraphicsPath
 
         ' The Tag holds "diameter[,Ls,Ts,Ds]". The button is clipped to a circle of that diameter,
         ' with the same inset on x and y, so the button is assumed to be square. Example: BtnFirst
@@ -878,9 +878,9 @@ Public Class Main
                 ' First and Last send 0 here, which would mean Next, but they are disabled for
                 ' picture quality.
                 If ChangeValue = -1 Then
-                    Camera.SetImgSetting(CType(SelectedControlIdx, eImgSetting), eSetType.PreviousValue, 0)
+                    Camera.SetImgSetting(SelectedControlIdx, eSetType.PreviousValue, 0)
                 Else
-                    Camera.SetImgSetting(CType(SelectedControlIdx, eImgSetting), eSetType.NextValue, 0)
+                    Camera.SetImgSetting(SelectedControlIdx, eSetType.NextValue, 0)
                 End If
                 UpdateParameters()
                 EnableDisableChangeButtons()
@@ -892,7 +892,7 @@ Public Class Main
                     ChangeValue = 0
                 End If
 
-                Camera.SetImgSetting(CType(SelectedControlIdx, eImgSetting), ChangeType, ChangeValue)
+                Camera.SetImgSetting(SelectedControlIdx, ChangeType, ChangeValue)
                 UpdateParameters()
                 EnableDisableChangeButtons()
         End Select
@@ -942,7 +942,7 @@ Public Class Main
         EnableDisableChangeButtons()
     End Sub
 
-    Private Async Sub BtnShoot_Click(sender As Object, e As EventArgs) Handles BtnShoot.Click
+    Private Sub BtnShoot_Click(sender As Object, e As EventArgs) Handles BtnShoot.Click
         Shoot()
     End Sub
 
@@ -983,7 +983,6 @@ Public Class Main
 
             For Index As Integer = 0 To LastIndex Step StepValue
                 ShowNotification(String.Format("Shooting image #{0}", ImageNumber), True)
-                If gCancellationTS.IsCancellationRequested Then Exit For
                 If gCancellationTS.IsCancellationRequested Then Exit For
 
                 Dim DelayTask As Task = Nothing
