@@ -24,7 +24,7 @@ Partial Public Class ABCanon7
     End Function
 
 
-#Region "GET ONE PARMAETER"
+#Region "GET ONE PARAMETER"
     ''' <summary>
     ''' Has no token, so this retries until the camera stops returning BUSY. None of the async
     ''' methods update CameraError.
@@ -72,7 +72,7 @@ Partial Public Class ABCanon7
 
 #End Region
 
-#Region "SET ONE PARMAETER"
+#Region "SET ONE PARAMETER"
     ''' <summary>
     ''' Has no token, so this retries until the result is not BUSY. The result is returned raw.
     ''' </summary>

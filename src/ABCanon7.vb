@@ -253,16 +253,16 @@ Partial Public Class ABCanon7
         Dim CData As IntPtr
         ans = ABCanonBuildCameraList(CData)
         If IsError(ans) Or ans = 0 Then Return Nothing
-        Dim a(ans - 1) As sCameraData
-        For StackIdx As Integer = 0 To a.Length - 1
+        Dim Cameras(ans - 1) As sCameraData
+        For CameraIdx As Integer = 0 To Cameras.Length - 1
             ' Each structure is copied out at a stride of SizeOf(sCameraData). For example,
             ' element 2 is read at CData + 2 * size.
-            a(StackIdx) = CType(Marshal.PtrToStructure(CData + StackIdx * Marshal.SizeOf(GetType(sCameraData)), GetType(sCameraData)), sCameraData)
+            Cameras(CameraIdx) = CType(Marshal.PtrToStructure(CData + CameraIdx * Marshal.SizeOf(GetType(sCameraData)), GetType(sCameraData)), sCameraData)
         Next
         ' The list is released only after every entry has been copied into managed structures, so
         ' the returned array does not depend on the native list.
         ABCanonReleaseCameraList(CData)
-        Return a
+        Return Cameras
     End Function
 
     Public Sub New(ByVal ConnectMode As eConnectMode, ByVal Param As UInt32)
@@ -515,7 +515,7 @@ Partial Public Class ABCanon7
     ''' <summary>
     ''' Only one shot may run at a time; a second call throws while gShootTCS is still set.
     ''' </summary>
-    Public Async Function ShootAsyc() As Task(Of eErrors)
+    Public Async Function ShootAsync() As Task(Of eErrors)
         If Me.gShootTCS IsNot Nothing Then
             Throw New InvalidOperationException("Shooting already in progress")
         End If

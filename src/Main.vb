@@ -208,17 +208,17 @@ Public Class Main
         BtnShoot.ImageIndex = iShootButtonImageIndex(False)
     End Sub
 
-    Private Delegate Sub DlgInvokeCameraElement(ByRef CameraEvent As sEvent)
+    Private Delegate Sub DlgInvokeCameraEvent(ByRef CameraEvent As sEvent)
 
     ''' <summary>
     ''' Invoke runs the handler on the form's thread and waits for it to finish before the camera
     ''' callback returns.
     ''' </summary>
     Private Sub Camera_CameraEvent(Camera As ABCanon7, ByRef CameraEvent As ABCanon7.sEvent) Handles Camera.CameraEvent
-        Invoke(New DlgInvokeCameraElement(AddressOf InvokeCameraElement), New Object() {CameraEvent})
+        Invoke(New DlgInvokeCameraEvent(AddressOf InvokeCameraEvent), New Object() {CameraEvent})
     End Sub
 
-    Private Sub InvokeCameraElement(ByRef CameraEvent As sEvent)
+    Private Sub InvokeCameraEvent(ByRef CameraEvent As sEvent)
 
         CameraEvent.Handled = True
 
@@ -992,7 +992,7 @@ Public Class Main
                     DelayTask = Task.Delay(RegConfig.TimerInterval * 1000, gCancellationTS.Token)
                 End If
 
-                Dim Result As ABCanon7.eErrors = Await Camera.ShootAsyc()
+                Dim Result As ABCanon7.eErrors = Await Camera.ShootAsync()
                 ' A failed shot keeps the same number for the next attempt.
                 If Result = ABCanon7.eErrors.ABC_RETVAL_OK Then
                     ImageNumber += 1

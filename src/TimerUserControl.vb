@@ -16,7 +16,7 @@ Public Class TimerUserControl
         End Set
     End Property
 
-    Private Sub xx_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MM.ValueChanged, SS.ValueChanged
+    Private Sub MMSS_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MM.ValueChanged, SS.ValueChanged
         ' Fires for either field, so one Value assignment may raise this twice.
         RaiseEvent ValueChanged(Me, New EventArgs)
     End Sub

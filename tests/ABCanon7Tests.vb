@@ -166,16 +166,16 @@ Public Class ABCanon7Tests
     End Sub
 
     <Fact>
-    Public Sub ShootAsyc_ReturnsOnceDownloaded_ASecondCallThrows_RefusalsGiveTheReason()
+    Public Sub ShootAsync_ReturnsOnceDownloaded_ASecondCallThrows_RefusalsGiveTheReason()
         Using Camera As New ABCanon7(eConnectMode.FirstAvailable, 0)
             Dim Folder As String = NewFolder()
             Assert.True(Camera.SetSaveFilename(Folder & "\A_", 3))
             Camera.SetDownloadMode(eDownloadMode.SaveToFile)
-            Dim Shot As Task(Of eErrors) = Camera.ShootAsyc()
-            Assert.Throws(Of InvalidOperationException)(Sub() Camera.ShootAsyc().GetAwaiter().GetResult())
+            Dim Shot As Task(Of eErrors) = Camera.ShootAsync()
+            Assert.Throws(Of InvalidOperationException)(Sub() Camera.ShootAsync().GetAwaiter().GetResult())
             Assert.Equal(eErrors.ABC_RETVAL_OK, Shot.Result)
             Assert.True(File.Exists(Path.Combine(Folder, "A_001.JPG")))
-            Assert.Equal(eErrors.ABC_RETVAL_OK, Camera.ShootAsyc().Result)
+            Assert.Equal(eErrors.ABC_RETVAL_OK, Camera.ShootAsync().Result)
 
             Assert.Equal(eShootingDeniedReason.ALLOWED, Camera.IsShootAllowed)
             Camera.SetImgSetting(eImgSetting.ABC_IMGSETTING_DRIVE_MODE, eSetType.SetToValue, eSPDriveMode.ABC_DRIVEMODE_SELF_TIMER)
@@ -196,17 +196,17 @@ Public Class ABCanon7Tests
             Assert.True(Camera.SetSaveFilename(Folder & "\B_", 2))
             Camera.SetDownloadMode(eDownloadMode.SaveToFile)
             Camera.ImageCounter = 7
-            Camera.ShootAsyc().Wait()
+            Camera.ShootAsync().Wait()
             Assert.True(Camera.SetOverrideFilename(Folder & "\special"))
-            Camera.ShootAsyc().Wait()
-            Camera.ShootAsyc().Wait()
+            Camera.ShootAsync().Wait()
+            Camera.ShootAsync().Wait()
             Assert.Equal({"B_07.JPG", "B_09.JPG", "special.JPG"}, Saved())
             Assert.Equal(10UI, Camera.ImageCounter)
 
             Camera.SetDownloadMode(eDownloadMode.Discard)
             Dim Free As UInteger = Camera.CFFreeKbytes
             Assert.Equal(eErrors.ABC_RETVAL_OK, Camera.SaveTo(eSaveTarget.SaveToBoth))
-            Camera.ShootAsyc().Wait()
+            Camera.ShootAsync().Wait()
             Assert.Equal(3, Saved().Length)
             Assert.Equal(Free - 3600UI, Camera.CFFreeKbytes)
 
